@@ -411,6 +411,7 @@ Public Class frmMain
                 ' from the designer stay.
                 menuJunl.DropDownItems.Remove(itmnew)
             Next
+            MenuBtnArrayList.Clear()
 
             MenuFileName.Clear()
             'データ読み込み
@@ -432,8 +433,8 @@ Public Class frmMain
                 itmnew.Text = wrktyp.strJunl
                 itmnew.CheckOnClick = True
                 menuJunl.DropDownItems.Add(itmnew)
-                ' Each rebuilt item gets its own handler. The items removed above are not added
-                ' back to the menu.
+                ' Each rebuilt item gets its own handler. The items removed above are dropped from
+                ' MenuBtnArrayList, so the radio buttons and SelectGenre use the rebuilt items.
                 AddHandler itmnew.Click, AddressOf Me.MenuJunlItem_Click
 
 

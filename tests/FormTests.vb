@@ -120,4 +120,18 @@ Public Class FormTests
         Assert.True(form.IsDisposed)
     End Sub
 
+    <Fact>
+    Public Sub GenreButtonChecksRebuiltMenuAfterImport()
+        Save("Work", "JUNL.JNL", Genres("いぬ", "INU.DAT", "ねこ", "NEKO.DAT", "とり", "TORI.DAT"))
+        Save("Work", "A.DAT", Pictures(5, 1, 6, 2))
+        Dim closer As New Timer With {.Interval = 200}
+        AddHandler closer.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(f) f IsNot form).ToList.ForEach(Sub(f) f.Close())
+        closer.Start()
+        form.menuTorikomi.PerformClick()
+        closer.Stop()
+        form.Junl2Btn.Checked = True
+        Assert.True(GenreItem("ねこ").Checked)
+        Assert.Equal(6, Hidden())
+    End Sub
+
 End Class
