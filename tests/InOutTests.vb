@@ -13,10 +13,10 @@ Public Class InOutTests
         Dim clsTorikomi As New clsEnginInOut
         Assert.True(clsTorikomi.InOutDataFiles(), clsTorikomi.GetErrMsg)
         Assert.Equal({1, 2, 5}, Load("img", "KAGE.DAT").Keys.Cast(Of Integer))
-        Assert.Equal({6, 7}, Load("img", "NEWMADO.DAT").Keys.Cast(Of Integer))
+        Dim srNew As SortedList = Load("img", "NEWMADO.DAT")
+        Assert.Equal({6, 7}, srNew.Keys.Cast(Of Integer))
         Assert.Equal("NEWMADO.DAT", CType(Load("img", "JUNL.JNL")(3), clsJunlTyp).strJunlFname)
         Assert.Equal({"A.DAT.OLD", "B.DAT.OLD", "JUNL.JNL"}, Directory.GetFiles(Folder("Work")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
-        Dim srNew As SortedList = Load("img", "NEWMADO.DAT")
         Assert.Equal(Color.FromArgb(0, 7, 0).ToArgb, CType(srNew(7), clsEnginTyp).imgDISP.GetPixel(0, 0).ToArgb)
     End Sub
 
