@@ -9,6 +9,7 @@ Public Class clsEnginCtrl
     'データメモリー
     Private printDataMem() As Integer '表示データ順
     Private printNowDataMem As Integer '表示中のデータの順番
+    Private printRandm As Integer '表示データ順の指定(1=ランダム)
     'データ本体
     Private prSrList As SortedList
     Private prSrJUNL As SortedList
@@ -87,8 +88,10 @@ Public Class clsEnginCtrl
         Try
             printNowDataMem = printNowDataMem + 1
             If printNowDataMem > UBound(printDataMem) Then
-                NextFile(pBflg)
-                WideMem(0)
+                If NextFile(pBflg) = False Then
+                    Return bRtn
+                End If
+                WideMem(printRandm)
             End If
             Dim EnginDat As clsEnginTyp
             EnginDat = CType(prSrList.Item(printDataMem(printNowDataMem)), clsEnginTyp)
@@ -103,13 +106,15 @@ Public Class clsEnginCtrl
         End Try
         Return bRtn
     End Function
-    Public Function PresrvData(ByRef pBflg As Boolean, ByRef pRect As Rectangle, ByRef pBMPhide As Bitmap, ByRef pBMPdisp As Bitmap) As Boolean
+    Public Function PresrvData(ByRef pBflg As Boolean, ByRef pRect As Rectangle, ByRef pBMPhide As Bitmap, ByRef pBMPdisp As Bitmap, ByRef pstrHideSnd As String, ByRef pstrDispSnd As String) As Boolean
         Dim bRtn As Boolean
         Try
             printNowDataMem = printNowDataMem - 1
             If printNowDataMem < LBound(printDataMem) Then
-                PresrvFile(pBflg)
-                WideMem(0)
+                If PresrvFile(pBflg) = False Then
+                    Return bRtn
+                End If
+                WideMem(printRandm)
                 printNowDataMem = UBound(printDataMem)
             End If
             Dim EnginDat As clsEnginTyp
@@ -117,6 +122,8 @@ Public Class clsEnginCtrl
             pRect = EnginDat.recClip
             pBMPhide = EnginDat.imgHIDE
             pBMPdisp = EnginDat.imgDISP
+            pstrHideSnd = EnginDat.strHideSnd
+            pstrDispSnd = EnginDat.strDispSnd
             bRtn = True
         Catch ex As Exception
 
@@ -126,6 +133,7 @@ Public Class clsEnginCtrl
     Public Function WideMem(ByVal pintRandm As Integer) As Boolean
         Dim bRtn As Boolean = False
         Try
+            printRandm = pintRandm
             Dim idic As IDictionaryEnumerator
             Dim EnginDat As clsEnginTyp
             Dim strDats(,) As String = Nothing
@@ -208,7 +216,9 @@ Public Class clsEnginCtrl
         Catch ex As Exception
 
         Finally
-
+            If Not fsSr Is Nothing Then
+                fsSr.Close()
+            End If
         End Try
         Return bRtn
     End Function
@@ -237,7 +247,9 @@ Public Class clsEnginCtrl
         Catch ex As Exception
 
         Finally
-
+            If Not fsSr Is Nothing Then
+                fsSr.Close()
+            End If
         End Try
         Return bRtn
     End Function
@@ -294,7 +306,9 @@ Public Class clsEnginCtrl
         Catch ex As Exception
 
         Finally
-
+            If Not fsSr Is Nothing Then
+                fsSr.Close()
+            End If
         End Try
         Return bRtn
     End Function

@@ -155,8 +155,11 @@ Public Class clsEnginInOut
             '   Change file name.
             For intια = 0 To UBound(prstrFileList)
                 '-----------------------------------------------------------------------
-                'Rename src to dst.
+                'Rename src to dst, in place of the dst of an earlier run.
                 '-----------------------------------------------------------------------
+                If File.Exists(prstrFileList(intια) & ".OLD") = True Then
+                    File.Delete(prstrFileList(intια) & ".OLD")
+                End If
                 Rename(prstrFileList(intια), prstrFileList(intια) & ".OLD")
             Next
             bRet = True                                                                 '--> Success.
@@ -220,7 +223,7 @@ Public Class clsEnginInOut
                         fs.Close()                                                  'Close the Serailize file.
 
                         'Add data to table.
-                        srWkTbl.Add(TmpTyp.intNo, TmpTyp)
+                        srWkTbl(TmpTyp.intNo) = TmpTyp                              'Replaces one added by an earlier run.
                         '-----------------------------------------------------------
                         'Save to file.
                         fs = New FileStream(strFMEI, FileMode.OpenOrCreate, FileAccess.Write)  'Create a File Stream Object.
@@ -259,6 +262,9 @@ Public Class clsEnginInOut
             pvErrMsg = ex.Message
             Exit Try
         Finally
+            If fs Is Nothing = False Then
+                fs.Close()
+            End If
         End Try
         Return bRet
     End Function
@@ -303,7 +309,9 @@ Public Class clsEnginInOut
             pvErrMsg = ex.Message
             Exit Try
         Finally
-
+            If fs Is Nothing = False Then
+                fs.Close()
+            End If
         End Try
         Return bRet
     End Function
@@ -344,7 +352,9 @@ Public Class clsEnginInOut
             pvErrMsg = ex.Message
             Exit Try
         Finally
-
+            If fs Is Nothing = False Then
+                fs.Close()
+            End If
         End Try
         Return bRet
     End Function

@@ -190,7 +190,7 @@ Public Class frmMain
         btnNext.Enabled = False
         btnPrs.Enabled = False
 
-        prclsData.PresrvData(wrkflg, prrecRect, prbmpHide, prbmpDisp)
+        prclsData.PresrvData(wrkflg, prrecRect, prbmpHide, prbmpDisp, prstrHideSnd, prstrDispSnd)
         pbDraw.prrecRect = prrecRect
         pbDraw.BackImage = prbmpHide
 
@@ -383,6 +383,10 @@ Public Class frmMain
 
             'メニュー設定
             CreateMenu()
+            ' The new engine shows every genre, so the buttons, menu and label show すべて too.
+            AllJunlBtn.Checked = True
+            menuJunlAll.Checked = True
+            lblMode.Text = "すべて モード"
 
             MessageBox.Show("完了", "取込完了", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -546,7 +550,7 @@ Public Class frmMain
         btnNext.Enabled = False
         btnPrs.Enabled = False
 
-        prclsData.PresrvData(wrkflg, prrecRect, prbmpHide, prbmpDisp)
+        prclsData.PresrvData(wrkflg, prrecRect, prbmpHide, prbmpDisp, prstrHideSnd, prstrDispSnd)
         pbDraw.prrecRect = prrecRect
         pbDraw.BackImage = prbmpHide
 

@@ -76,7 +76,9 @@ Public Class FormTests
     Public Sub PreviousGoesBackAcrossFiles()
         Dim seq() As Integer = {Hidden()}.Concat(Steps(form.Button1, 3)).ToArray
         form.Button1.PerformClick()
-        Assert.Equal({seq(3), seq(2), seq(1), seq(0)}, Steps(form.Button2, 4))
+        Assert.Equal({seq(3), seq(2), seq(1), seq(0), seq(3)}, Steps(form.Button2, 5))
+        Dim sound = Function(name As String) GetType(frmMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
+        Assert.Equal({"h" & seq(3) & ".wav", "d" & seq(3) & ".wav"}, {sound("prstrHideSnd"), sound("prstrDispSnd")})
     End Sub
 
     <Fact>
@@ -103,9 +105,13 @@ Public Class FormTests
 
     <Fact>
     Public Sub RandomShowsTheSamePictures()
+        Save("img", "KAGE.DAT", Pictures(1, 1, 2, 1, 5, 1, 6, 1, 7, 1, 8, 1, 9, 1, 10, 1))
         form.menuRandom.PerformClick()
         form.menuJunlAll.PerformClick()
-        Assert.Equal({1, 2, 3, 4}, {Hidden()}.Concat(Steps(form.Button1, 3)).OrderBy(Function(i) i))
+        Dim seq() As Integer = {Hidden()}.Concat(Steps(form.Button1, 19)).ToArray
+        Assert.Equal(Enumerable.Range(1, 10), seq.Take(10).OrderBy(Function(i) i))
+        'The second time round, KAGE.DAT is reached by crossing from another file, and is still shuffled.
+        Assert.NotEqual({1, 2, 5, 6, 7, 8, 9, 10}, seq.Skip(10).Except({3, 4}))
     End Sub
 
     <Fact>
@@ -127,8 +133,11 @@ Public Class FormTests
         Dim closer As New Timer With {.Interval = 200}
         AddHandler closer.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(f) f IsNot form).ToList.ForEach(Sub(f) f.Close())
         closer.Start()
+        form.Junl3Btn.Checked = True
         form.menuTorikomi.PerformClick()
         closer.Stop()
+        Assert.True(form.AllJunlBtn.Checked And form.menuJunlAll.Checked)
+        Assert.Equal("すべて モード", form.lblMode.Text)
         form.Junl2Btn.Checked = True
         Assert.True(GenreItem("ねこ").Checked)
         Assert.Equal(6, Hidden())

@@ -8,7 +8,8 @@ Public Class InOutTests
     <Fact>
     Public Sub ImportSortsIntoGenreFilesAndAppends()
         Save("Work", "JUNL.JNL", Genres("かげ", "KAGE.DAT", "かくれんぼ", "KAKU.DAT", "まど", "NEWMADO.DAT"))
-        Save("Work", "A.DAT", Pictures(5, 1, 6, 3))
+        'Picture 2 is in KAGE.DAT already, as after a run that failed before renaming A.DAT.
+        Save("Work", "A.DAT", Pictures(2, 1, 5, 1, 6, 3))
         Save("Work", "B.DAT", Pictures(7, 3))
         Dim clsTorikomi As New clsEnginInOut
         Assert.True(clsTorikomi.InOutDataFiles(), clsTorikomi.GetErrMsg)
