@@ -19,6 +19,11 @@ Public Class FormTests
         ctrl.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctrl, {e})
     End Sub
 
+    'A private field of the form, as the program holds it.
+    Private Function Field(ByVal name As String) As Object
+        Return GetType(frmMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
+    End Function
+
     'The number of the picture shown hidden (red), or 0.
     Private Function Hidden() As Integer
         Return CType(form.pbDraw.BackImage, Bitmap).GetPixel(0, 0).R
@@ -44,7 +49,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub HoverPlaysHideSoundOncePerEntry()
-        Dim played = Function() CBool(GetType(frmMain).GetField("AudioFlag", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form))
+        Dim played = Function() CBool(Field("AudioFlag"))
         Dim middle As New MouseEventArgs(MouseButtons.None, 0, form.pbDraw.Width \ 2, form.pbDraw.Height \ 2, 0)
         Raise(form.pbDraw, "OnMouseMove", middle)
         Assert.True(played())
@@ -77,8 +82,7 @@ Public Class FormTests
         Dim seq() As Integer = {Hidden()}.Concat(Steps(form.Button1, 3)).ToArray
         form.Button1.PerformClick()
         Assert.Equal({seq(3), seq(2), seq(1), seq(0), seq(3)}, Steps(form.Button2, 5))
-        Dim sound = Function(name As String) GetType(frmMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
-        Assert.Equal({"h" & seq(3) & ".wav", "d" & seq(3) & ".wav"}, {sound("prstrHideSnd"), sound("prstrDispSnd")})
+        Assert.Equal({"h" & seq(3) & ".wav", "d" & seq(3) & ".wav"}, {Field("prstrHideSnd"), Field("prstrDispSnd")})
     End Sub
 
     <Fact>
