@@ -149,18 +149,18 @@ Public Class clsEnginInOut
     '==========================================================================================================
     Private Function ReNameWork() As Boolean
         Dim bRet As Boolean = False                                                     'Method return.
-        Dim intια As Integer = 0                                                        'Counter.
+        Dim i As Integer = 0                                                            'Counter.
 
         Try
             '   Change file name.
-            For intια = 0 To UBound(prstrFileList)
+            For i = 0 To UBound(prstrFileList)
                 '-----------------------------------------------------------------------
                 'Rename src to dst, in place of the dst of an earlier run.
                 '-----------------------------------------------------------------------
-                If File.Exists(prstrFileList(intια) & ".OLD") = True Then
-                    File.Delete(prstrFileList(intια) & ".OLD")
+                If File.Exists(prstrFileList(i) & ".OLD") = True Then
+                    File.Delete(prstrFileList(i) & ".OLD")
                 End If
-                Rename(prstrFileList(intια), prstrFileList(intια) & ".OLD")
+                Rename(prstrFileList(i), prstrFileList(i) & ".OLD")
             Next
             bRet = True                                                                 '--> Success.
             Exit Try
@@ -324,7 +324,7 @@ Public Class clsEnginInOut
     Private Function ReadData(ByRef psrTbl() As SortedList) As Boolean
         Dim bRet As Boolean = False                                                     'Method return.
         Dim fs As FileStream                                                            'File stream.
-        Dim intι As Integer = 0                                                         'Counter.
+        Dim i As Integer = 0                                                            'Counter.
         Dim bf As BinaryFormatter = New BinaryFormatter()                               'シリアライザ
 
         fs = Nothing
@@ -332,18 +332,18 @@ Public Class clsEnginInOut
         Try
             psrTbl = Nothing
             ReDim psrTbl(UBound(prstrFileList))                                         'ReDimension.
-            For intι = 0 To UBound(psrTbl)
+            For i = 0 To UBound(psrTbl)
                 '-----------------------------------------------------------------------
-                If psrTbl(intι) Is Nothing = False Then
-                    psrTbl(intι).Clear()
+                If psrTbl(i) Is Nothing = False Then
+                    psrTbl(i).Clear()
                 End If
 
                 '-----------------------------------------------------------------------
                 'Read from file.
-                psrTbl(intι) = Nothing
-                psrTbl(intι) = New SortedList                                           'Create a SortedList Table Object.
-                fs = New FileStream(prstrFileList(intι), FileMode.Open, FileAccess.Read)
-                psrTbl(intι) = CType(bf.Deserialize(fs), SortedList)                    'Read of SortedList.
+                psrTbl(i) = Nothing
+                psrTbl(i) = New SortedList                                              'Create a SortedList Table Object.
+                fs = New FileStream(prstrFileList(i), FileMode.Open, FileAccess.Read)
+                psrTbl(i) = CType(bf.Deserialize(fs), SortedList)                       'Read of SortedList.
                 fs.Close()                                                              'Close the Serailize file.
             Next
             bRet = True
@@ -368,7 +368,7 @@ Public Class clsEnginInOut
         Dim bRet As Boolean = False                                                     'Method return.
         Dim strFPath As String = ""                                                     'Directory c/w subdirectory.
         Dim strWork As String = ""                                                      'Work Working Variavle.
-        Dim intι As Integer = 0                                                         'Counter.
+        Dim i As Integer = 0                                                            'Counter.
 
         Try
             prstrFileList = Nothing
@@ -379,9 +379,9 @@ Public Class clsEnginInOut
                 Exit Try
             End If
             For Each strWork In IO.Directory.GetFiles(strFPath, "*" & prConImgName)     'File loop.
-                intι = intι + 1                                                         'Count up.
-                ReDim Preserve prstrFileList(intι - 1)                                  'redimension.
-                prstrFileList(intι - 1) = strWork                                       'Copy file.
+                i = i + 1                                                               'Count up.
+                ReDim Preserve prstrFileList(i - 1)                                     'redimension.
+                prstrFileList(i - 1) = strWork                                          'Copy file.
             Next
             '-----------------------------------------------------------------------
             If prstrFileList Is Nothing = True Then
