@@ -282,12 +282,11 @@ Public Class frmMain
         Dim wrktyp As clsJunlTyp
         Dim junlData As SortedList
         Dim flg As Integer = 0
-        Dim everyFlg As Integer = 0
 
         If menuRandom.Checked = True Then
-            everyFlg = 1
+            flg = 1
         Else
-            everyFlg = 0
+            flg = 0
         End If
 
         junlData = prclsData.GetJunlList()
