@@ -294,7 +294,7 @@ Public Class frmMain
         ' back to look up the genre.
         wrktyp = junlData(CInt(menuItem.Name))
         '再初期化
-        prclsData.ReInit(wrktyp.strJunlFname, everyFlg)
+        prclsData.ReInit(wrktyp.strJunlFname, flg)
 
         'メニューのチェック
         For Each menuJunl In MenuBtnArrayList
@@ -402,7 +402,7 @@ Public Class frmMain
         Dim wrkDE As DictionaryEntry
         Dim wrktyp As clsJunlTyp
         Dim itmnew As ToolStripMenuItem
-        Dim me_t As Exception
+        Dim ex As Exception
 
         Try
             ' Layout is suspended while genre items are removed and added.
@@ -451,7 +451,7 @@ Public Class frmMain
 
             Me.ResumeLayout(False)
 
-        Catch me_t
+        Catch ex
 
         End Try
 
